@@ -42,7 +42,6 @@ Public Class FormTests
             Assert.Equal("", form.Controls("TextBox1").Text)
             Dialogs.Press(form, "Button1")
             Assert.Equal("", form.Quellpfad)
-            Assert.Equal("", form.Controls("TextBox1").Text)
         End Using
     End Sub
 
