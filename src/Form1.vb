@@ -26,6 +26,7 @@ Public Class Form1
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
         ' A cancelled dialog leaves the path empty, so the earlier choice is dropped.
         Quellpfad = "" 'Setzt Quellpfad wieder auf leer
+        Button3.Enabled = False
         Dim Ordner As New FolderBrowserDialog 'Erzeuge neues Objekt der BrowserKlasse
         Dim Bestätigung As DialogResult 'Dient als Rückbestätigung für Browser
         Bestätigung = Ordner.ShowDialog() 'Rückbestätigung für Browser
@@ -53,6 +54,7 @@ Public Class Form1
         If ErrorCode = 11 Then 'Wenn -keine Datein gefunden- >> Meldungsfenster erzeugen, Error-Code zurücksetzen und Textbx leeren und beenden
             MsgBox("In dem von Ihnen gewählten Quellverzeichniss befinden sich keine STP-Dateien." & vbLf & "Bitte wählen sie sein anderes Quellverzeichniss und drücken sie anschließend auf den Konvertierungsbutton!", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "Quellpfad")
             ErrorCode = 0
+            Quellpfad = ""
             TextBox1.Text = ""
             Exit Sub
         End If
@@ -65,6 +67,7 @@ Public Class Form1
 
     Private Sub Button2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button2.Click
         Zielpfad = "" 'Setzt Zielpfad wieder auf leer
+        Button3.Enabled = False
         Dim Ordner As New FolderBrowserDialog 'Erzeuge neues Objekt der BrowserKlasse
         Dim Bestätigung As DialogResult 'Dient als Rückbestätigung für Browser
         Bestätigung = Ordner.ShowDialog() 'Rückbestätigung für Browser
@@ -224,14 +227,14 @@ Public Class Form1
             CATIA.Application.DisplayFileAlerts = True
 
 
-            Dim percent As Long
+            Dim percent As Double
             ' On the last file the counter is held at files.Length - 1. With a single file this
             ' gives 0, which the clamp below raises to the minimum of 1.
             If i = files.Length Then
                 i = files.Length - 1
             End If
-            ' percent is a Long, so the share is rounded. 4 files give 25, and 8 files give 12.5,
-            ' which rounds to 12.
+            ' percent is a Double, so the share is not rounded. 4 files give 25, and 8 files give
+            ' 12.5.
             percent = 100 / files.Length
             ' ProgressBar.Value throws outside Minimum..Maximum, so the product is clamped. For 4
             ' files the bar shows 25, 50, 75, 75.

@@ -35,11 +35,13 @@ Public Class FormTests
 
     <Fact>
     Public Sub SourceFolderWithoutStepFilesOrCancelledLeavesPathEmpty()
-        Using form As New Form1, dialogs As New Dialogs(Dialogs.NewFolder(), DialogResult.OK, DialogResult.Cancel)
+        Using form As New Form1, dialogs As New Dialogs(Dialogs.NewFolder(), DialogResult.OK, Dialogs.NewFolder(), DialogResult.Cancel)
             form.Show()
             Dialogs.Press(form, "Button1")
             Assert.Equal({"Browse For Folder", "Quellpfad"}, dialogs.Titles)
             Assert.Equal("", form.Controls("TextBox1").Text)
+            Dialogs.Press(form, "Button2")
+            Assert.False(form.Controls("Button3").Enabled)
             Dialogs.Press(form, "Button1")
             Assert.Equal("", form.Quellpfad)
         End Using
