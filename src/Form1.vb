@@ -153,7 +153,7 @@ Public Class Form1
 
         'In den nächsten Zeilen wird das Makro beim Öffnen der Dateien sehr langsam (besonders im sehr groesen Dateien) überprüfen Sie bei gößeren files-Anzahlen die Progress Bar  bei 40 - 60 % gibt es einen Hänger!
         Dim doc, targetDocument As Document
-        Dim fulln, FullFl, exte, targetPath, filen As String
+        Dim fulln, documentType, baseName, targetPath, filen As String
         Dim Konvert() As String
         Dim i As Integer = 1
         For Each filen In files 'Für jede Datei im files () Array diesen Ablauf
@@ -176,19 +176,18 @@ Public Class Form1
             targetDocument = CATIA.ActiveDocument 'Umwandeln in aktives Dokument
             fulln = targetDocument.Name 'Den aktuellen Namen sichern um auch die Dateiendung zu erhalten
             ' The document name is split at ".CAT", e.g. "Bracket.CATPart" gives Konvert(0) =
-            ' "Bracket" and Konvert(1) = "Part". Note that exte gets the base name and FullFl the
-            ' type.
+            ' "Bracket" and Konvert(1) = "Part".
             Konvert = Split(fulln, ".CAT") 'den Dateinamen bei ".Cat" splitten
-            FullFl = Konvert(1) 'Speichert die Dateiendung
-            exte = Konvert(0) 'Speichert den Dateinamen
+            documentType = Konvert(1) 'Speichert die Dateiendung
+            baseName = Konvert(0) 'Speichert den Dateinamen
 
             ' Only Part and Product are saved and closed. A document of any other type stays open
             ' in CATIA.
-            If FullFl = "Part" Then 'wenn Dateiendung Part, dann spiechere als Part
+            If documentType = "Part" Then 'wenn Dateiendung Part, dann spiechere als Part
                 ' CATIA's own file prompts are turned off so SaveAs does not stop on them. The
                 ' overwrite question is asked here instead.
                 CATIA.Application.DisplayFileAlerts = False
-                targetPath = Zielpfad & exte & ".CATPart"
+                targetPath = Zielpfad & baseName & ".CATPart"
                 If CATIA.FileSystem.FileExists(targetPath) Then 'Datei existiert schon ... Warnmeldung Ueberschreiben erzeugen
                     answer = MsgBox("Die Datei" & vbLf & targetPath & vbLf & "existiert schon!" & vbLf & "Wollen Sie diese Datei überschreiben?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Speichern Unter...")
 
@@ -205,9 +204,9 @@ Public Class Form1
                     targetDocument.Close()
                 End If
 
-            ElseIf FullFl = "Product" Then 'wenn Dateiendung Product dann spiechere als Product
+            ElseIf documentType = "Product" Then 'wenn Dateiendung Product dann spiechere als Product
                 CATIA.Application.DisplayFileAlerts = False
-                targetPath = Zielpfad & exte & ".CATProduct"
+                targetPath = Zielpfad & baseName & ".CATProduct"
                 If CATIA.FileSystem.FileExists(targetPath) Then  'Datei existiert schon ... Warnmeldung Ueberschreiben erzeugen
                     answer = MsgBox("Die Datei" & vbLf & targetPath & vbLf & "existiert schon!" & vbLf & "Wollen Sie diese Datei und alle angehängten Kinder überschreiben?", MsgBoxStyle.Critical Or MsgBoxStyle.YesNo Or MsgBoxStyle.Question, "Speichern Unter...")
 
