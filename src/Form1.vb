@@ -31,7 +31,7 @@ Public Class Form1
         Dim Bestätigung As DialogResult 'Dient als Rückbestätigung für Browser
         Bestätigung = Ordner.ShowDialog() 'Rückbestätigung für Browser
         If Bestätigung = DialogResult.OK Then 'Wenn Browser mit OK beendet dann >> setzt den Stringwert für Quellpfad auf den ausgewählten Verzeichnispfad
-            Quellpfad = Ordner.SelectedPath.ToString
+            Quellpfad = Ordner.SelectedPath
         End If
         If Quellpfad <> "" Then 'Wenn der Quellpfad nich leer ist.....
             ' A root such as C:\ already ends with the separator, so it is only added when
@@ -72,7 +72,7 @@ Public Class Form1
         Dim Bestätigung As DialogResult 'Dient als Rückbestätigung für Browser
         Bestätigung = Ordner.ShowDialog() 'Rückbestätigung für Browser
         If Bestätigung = DialogResult.OK Then 'Wenn Browser mit OK beendet dann >> setzt den Stringwert für Zielpfad auf den ausgewählten Verzeichnispfad
-            Zielpfad = Ordner.SelectedPath.ToString
+            Zielpfad = Ordner.SelectedPath
         End If
         If Zielpfad <> "" Then 'Wenn der Zielpfad nicht leer ist.....
             If Not Zielpfad.EndsWith(System.IO.Path.DirectorySeparatorChar.ToString) Then Zielpfad = Zielpfad & System.IO.Path.DirectorySeparatorChar
@@ -152,14 +152,14 @@ Public Class Form1
         End If
 
         'In den nächsten Zeilen wird das Makro beim Öffnen der Dateien sehr langsam (besonders im sehr groesen Dateien) überprüfen Sie bei gößeren files-Anzahlen die Progress Bar  bei 40 - 60 % gibt es einen Hänger!
-        Dim doc, targetDocument As Document
+        Dim targetDocument As Document
         Dim fulln, documentType, baseName, targetPath, filen As String
         Dim Konvert() As String
         Dim i As Integer = 1
         For Each filen In files 'Für jede Datei im files () Array diesen Ablauf
             On Error Resume Next  ' Aktiviert "Fehlerbehandlung" für den nachfolgenden Abschnitt
             ' One unreadable file ends the whole run. Files converted before it stay saved.
-            doc = CATIA.Documents.Open(filen)
+            CATIA.Documents.Open(filen)
             If Err.Number Then 'Test ob Fehler entstanden ist (d.h Abbruch), dann Meldung ausgeben und Makro beenden
                 MsgBox("Die aktuelle STP-Datei" & vbLf & filen & vbLf & "konnte nicht gelesen werden!" & vbLf & "Stellen sie sicher das sie eine gültige STP-Lizenz (ST1) besitzen" & vbLf & "Falls die Lizenz geladen ist, ist die STP-Datei beschädigt!", MsgBoxStyle.Critical Or MsgBoxStyle.OkOnly, "Fehler beim öffnen")
                 TextBox1.Text = Nothing
@@ -254,8 +254,7 @@ Public Class Form1
                     "Makro erfolgreich beendet")
 
         If (answer = MsgBoxResult.Yes) Then
-            Dim Process
-            Process = CATIA.SystemService.ExecuteProcessus("C:\WINDOWS\explorer.exe " & Zielpfad)
+            CATIA.SystemService.ExecuteProcessus("C:\WINDOWS\explorer.exe " & Zielpfad)
         End If
         CATIA.Visible = True
     End Sub
@@ -282,7 +281,6 @@ Public Class Form1
             ' CATIA stays Nothing here. The caller checks for that before using it.
             ErrorCode = 10 'Wenn nein, dann ErrorCode erzeugen und Makro beenden
             Exit Sub
-        Else
         End If
     End Sub
 
